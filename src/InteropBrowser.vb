@@ -139,6 +139,12 @@ Partial Public Class InteropBrowser
         ' This cast throws unless clsMyToolStripRenderer derives from
         ' ToolStripProfessionalRenderer.
         CType(Me.ToolStripMain.Renderer, ToolStripProfessionalRenderer).RoundedEdges = False
+        ' Mono lays out a ToolStripTextBox at its preferred width, which is 0 while it is empty, so
+        ' the find box is given its designed width as a minimum.
+        txtFind.TextBox.MinimumSize = New Size(100, 0)
+        ' Mono gives a text box a fixed WindowText colour; reset it so that the text follows the
+        ' control's ForeColor, which the host sets through ForegroundColor.
+        RichTextBox1.ResetForeColor()
         RichTextBox1.Font = My.Settings.TextBoxFont
         RichTextBox1.AllowDrop = True
         RichTextBox1.EnableAutoDragDrop = True
@@ -643,6 +649,8 @@ Partial Public Class InteropBrowser
         Select Case i
             Case Is > -1
                 RichTextBox1.SelectionStart = i
+                ' Mono's RichTextBox.Find returns the match without selecting it.
+                RichTextBox1.SelectionLength = Me.txtFind.Text.Length
             Case -1
                 RichTextBox1.SelectionStart = 0
                 RichTextBox1.SelectionLength = 0
