@@ -378,7 +378,8 @@ Partial Public Class InteropBrowser
     ''' <summary>
     ''' The checks run in order and only one branch applies. Content already holding a CRLF pair is
     ''' returned unchanged. Otherwise only doubled LFs are converted, for example "a" LF LF "b"
-    ''' becomes "a" CRLF CRLF "b", while single LFs stay as they are.
+    ''' becomes "a" CRLF CRLF "b", while single LFs stay as they are. Lone CRs become CRLF, and CRLFs
+    ''' stay CRLF.
     ''' </summary>
     Private Function FixCarriageReturns(ByVal content As String) As String
         If content.Contains(vbCrLf & vbCrLf) Then
@@ -386,7 +387,7 @@ Partial Public Class InteropBrowser
         ElseIf content.Contains(vbLf & vbLf) Then
             Return content.Replace(vbLf & vbLf, vbCrLf & vbCrLf)
         ElseIf content.Contains(vbCr) Then
-            Return content.Replace(vbCr, vbCrLf)
+            Return content.Replace(vbCrLf, vbCr).Replace(vbCr, vbCrLf)
         ElseIf content.Contains(vbLf) Then
             Return content.Replace(vbLf, vbCrLf)
         End If
@@ -565,13 +566,15 @@ Partial Public Class InteropBrowser
 
     ''' <summary>
     ''' File.WriteAllLines ends every line, including the last, with a newline. Encoding.UTF8 and
-    ''' Encoding.Unicode write a byte-order mark. The label changes only when the write succeeds.
+    ''' Encoding.Unicode write a byte-order mark. The label changes only when the write succeeds;
+    ''' a failed write is reported in a message box.
     ''' </summary>
     Private Sub SaveFile(fileName As String, encoding As Encoding)
         Try
             File.WriteAllLines(fileName, RichTextBox1.Lines, encoding)
             LabelFileName.Text = fileName
-        Catch
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation)
         End Try
     End Sub
 

@@ -79,6 +79,7 @@ Public Module clsPACReader
         Try
             Dim res As Integer = UniPACClose(uniPacHandle)
             Console.WriteLine("CloseUniPAC returned " + CStr(res))
+            uniPacHandle = 0
             PACIsOpen = False
         Catch ex As Exception
             Console.WriteLine("CloseUniPAC failed")
@@ -104,7 +105,7 @@ Public Module clsPACReader
         Dim subCount As Integer
 
         Try
-            PACreader = New System.IO.BinaryReader(System.IO.File.Open(filename, System.IO.FileMode.Open))
+            PACreader = New System.IO.BinaryReader(System.IO.File.OpenRead(filename))
         Catch ex As Exception
             Return False
         End Try
@@ -115,6 +116,7 @@ Public Module clsPACReader
 
         'First byte should always be 1
         If header.Length = 0 OrElse header(0) <> 1 Then
+            PACreader.Close()
             Return False
         Else
             ' The shared list is cleared before parsing so cues from a previously read file do not
@@ -187,7 +189,6 @@ Public Module clsPACReader
                 textData = PACreader.ReadBytes(psh.length - temp)
 
                 Dim text As String = ""
-                Dim textBom As String = ""
                 Dim align_array() As Integer
                 Dim font_array() As Integer
                 ReDim align_array(0)
@@ -235,6 +236,7 @@ Public Module clsPACReader
                                         transcoder_res = UniPACCreateTranscoder(uniPacHandle, transcoderHandle, RealNameToPACFontName(fontOneCharset))
                                     Catch ex As Exception
                                         Console.WriteLine("Failed to create transcoder handle: " + ex.Message)
+                                        PACreader.Close()
                                         Return False
                                     End Try
                                 Else
@@ -242,6 +244,7 @@ Public Module clsPACReader
                                         transcoder_res = UniPACCreateTranscoder(uniPacHandle, transcoderHandle, RealNameToPACFontName(fontTwoCharset))
                                     Catch ex As Exception
                                         Console.WriteLine("Failed to create transcoder handle: " + ex.Message)
+                                        PACreader.Close()
                                         Return False
                                     End Try
                                 End If
@@ -295,8 +298,7 @@ Public Module clsPACReader
                                         End If
                                     Loop
 
-                                ' Italic run: bytes from i+2 up to a '.' are decoded as UTF-8 into
-                                ' textBom, not text.
+                                ' Italic run: bytes from i+2 up to a '.' are decoded as UTF-8.
                                 Case PAC_FONT_ITATLIC
 
                                     Dim bom_buf As Byte() = New Byte() {}
@@ -308,13 +310,13 @@ Public Module clsPACReader
                                                 bom_buf(j) = textData(i + j + 2)
                                                 j += 1
                                             Else
-                                                textBom = textBom + System.Text.Encoding.Unicode.GetString(System.Text.Encoding.Convert(System.Text.Encoding.UTF8, System.Text.Encoding.Unicode, bom_buf))
+                                                text = text + System.Text.Encoding.Unicode.GetString(System.Text.Encoding.Convert(System.Text.Encoding.UTF8, System.Text.Encoding.Unicode, bom_buf))
                                                 ReDim bom_buf(0)
                                                 i += j + 2
                                                 Exit Do
                                             End If
                                         Else
-                                            textBom = textBom + System.Text.Encoding.Unicode.GetString(System.Text.Encoding.Convert(System.Text.Encoding.UTF8, System.Text.Encoding.Unicode, bom_buf))
+                                            text = text + System.Text.Encoding.Unicode.GetString(System.Text.Encoding.Convert(System.Text.Encoding.UTF8, System.Text.Encoding.Unicode, bom_buf))
                                             ReDim bom_buf(0)
                                             i += j + 2
                                             Exit Do

@@ -17,6 +17,8 @@ Public Class FilesTests
         Assert.Equal("a" + vbCrLf + vbCrLf + "b", Viewer.RichTextBox1.Text)
         OpenFile(MakeFile("bare.srt", Encoding.UTF8.GetBytes("a" + vbLf + vbLf + "b")))
         Assert.Equal("a" + vbCrLf + vbCrLf + "b", Viewer.RichTextBox1.Text)
+        OpenFile(MakeFile("one.srt", Encoding.UTF8.GetBytes("1" + vbCrLf + "a" + vbCr + "b")))
+        Assert.Equal("1" + vbCrLf + "a" + vbCrLf + "b", Viewer.RichTextBox1.Text)
 
         Dim unknown As String = MakeFile("notes.doc", Encoding.UTF8.GetBytes("text"))
         OpenFile(unknown)
@@ -65,6 +67,17 @@ Public Class FilesTests
         Viewer.btnFileSaveAs.PerformClick()
         Assert.Equal(Encoding.Unicode.GetPreamble().Concat(Encoding.Unicode.GetBytes(Greek + Environment.NewLine)), File.ReadAllBytes(chosen))
         Assert.Equal(chosen, Viewer.LabelFileName.Text)
+
+        ' A failed write is reported, not passed over.
+        Dim message As Form = Nothing
+        Using held As New FileStream(chosen, FileMode.Open, FileAccess.Read, FileShare.None),
+              wait As Timer = WhenDialogShows(Sub(dialog)
+                                                  message = dialog
+                                                  dialog.Close()
+                                              End Sub)
+            Viewer.btnFileSave.PerformClick()
+        End Using
+        Assert.NotNull(message)
 
         Viewer.SaveEnabled = False
         Assert.False(Viewer.btnFileSave.Enabled OrElse Viewer.btnFileSaveAs.Enabled)

@@ -111,13 +111,16 @@ Public Class SubtitleFileTests
     <Fact>
     Public Sub PacReaderRules()
         Dim cues As String = PacFile(1,
-            Cue(1, {-1, 0, 0, 200}, Row(2, {&HE1, 255, &HE9}).Concat(Row(&HA, {&HE1, 255, &HE9})).ToArray()),
+            Cue(1, {-1, 0, 0, 200}, Row(2, New Byte() {&HE1, 255, &HE9, 31, 67}.Concat(Encoding.UTF8.GetBytes(" ítalic")).Concat({CByte(46)}).ToArray()).Concat(Row(&HA, {&HE1, 255, &HE9})).ToArray()),
             Cue(2, {0, 0, 0, 0}, {}, length:=1),
             Cue(3, {0, 0, 0, 0}, Row(2, Ascii("never read"))))
         clsPACReader.OpenUniPAC()
-        ' Font 1 rows take the first charset and font 2 rows the second; 255 is a space.
-        Assert.Equal("1" + vbTab + vbTab + "00:00:02:00" + Environment.NewLine + "á é" + vbCrLf + "α ι" + Environment.NewLine + Environment.NewLine,
-                     clsPACReader.ReadPACFile(cues, "Latin", "Greek"))
+        ' Font 1 rows take the first charset and font 2 rows the second; 255 is a space. An italic
+        ' run is UTF-8 up to a '.', and a file another reader holds open can still be read.
+        Using held As FileStream = File.OpenRead(cues)
+            Assert.Equal("1" + vbTab + vbTab + "00:00:02:00" + Environment.NewLine + "á é ítalic" + vbCrLf + "α ι" + Environment.NewLine + Environment.NewLine,
+                         clsPACReader.ReadPACFile(cues, "Latin", "Greek"))
+        End Using
         Assert.Equal("False", clsPACReader.ReadPACFile(PacFile(0, Cue(1, {0, 0, 0, 0}, Row(2, Ascii("x")))), "Latin", "Latin"))
     End Sub
 

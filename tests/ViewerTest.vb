@@ -34,8 +34,9 @@ Public MustInherit Class ViewerTest
 
     ''' <summary>
     ''' Answers the next modal dialog from a timer tick that runs inside the dialog's message loop.
+    ''' Disposing the returned timer stops the wait.
     ''' </summary>
-    Protected Shared Sub WhenDialogShows(ByVal answer As Action(Of Form))
+    Protected Shared Function WhenDialogShows(ByVal answer As Action(Of Form)) As Timer
         Dim timer As New Timer With {.Interval = 100}
         AddHandler timer.Tick, Sub()
                                    Dim dialog As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Modal)
@@ -44,7 +45,8 @@ Public MustInherit Class ViewerTest
                                    answer(dialog)
                                End Sub
         timer.Start()
-    End Sub
+        Return timer
+    End Function
 
     ''' <summary>
     ''' Types the file name into a file dialog and presses its Open or Save button.
