@@ -406,13 +406,12 @@ Partial Public Class InteropBrowser
     Private Function GetPACFile(ByVal fileName As String) As String
         'Opens a PAC file and returns the string content for display in the file viewer
         If Not fileName.ToLower.EndsWith("pac") Then Return ""
-        Dim TPStr As String = files.CharsetToPACLanguage(m_Charset)
-        Dim tpstr2 As String = TPStr
-        'tpstr2 is the displayed language encoding - char set will be used for link text
+        Dim fontOneCharset As String = files.CharsetToPACLanguage(m_Charset)
+        Dim fontTwoCharset As String = fontOneCharset
+        'fontTwoCharset is the displayed language encoding - char set will be used for link text
         '===============================  Read PAC file
         clsPACReader.OpenUniPAC()
-        Dim pacstring As String = clsPACReader.ReadPACFile(fileName, TPStr, tpstr2)
-        Return pacstring
+        Return clsPACReader.ReadPACFile(fileName, fontOneCharset, fontTwoCharset)
     End Function
 
     Private Function GetSTLFIle(ByVal fileName As String) As String
@@ -442,8 +441,7 @@ Partial Public Class InteropBrowser
     ''' text, including no selection, returns Nothing.
     ''' </summary>
     Private Function EncodingFromSelectedComboItem(ByVal cbo As ToolStripComboBox) As Encoding
-        Dim sText As String = cbo.Text
-        Select Case sText
+        Select Case cbo.Text
             Case "Default"
                 Return Encoding.Default
             Case "UTF-8"
@@ -457,9 +455,9 @@ Partial Public Class InteropBrowser
     Private Sub RichTextBox1_DragDrop(sender As Object, e As System.Windows.Forms.DragEventArgs) _
                 Handles RichTextBox1.DragDrop
 
-        If e.Data.GetDataPresent("FileDrop", True) = True Then
+        If e.Data.GetDataPresent(DataFormats.FileDrop, True) = True Then
             System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
-            Dim filePaths As String() = CType(e.Data.GetData("FileDrop"), String())
+            Dim filePaths As String() = CType(e.Data.GetData(DataFormats.FileDrop), String())
 
             If filePaths.Length() > 0 Then
                 If System.IO.File.Exists(filePaths(0)) Then
@@ -475,7 +473,7 @@ Partial Public Class InteropBrowser
 
         If e.Data.GetDataPresent(DataFormats.FileDrop) Then
 
-            Dim filePaths As String() = CType(e.Data.GetData("FileDrop"), String())
+            Dim filePaths As String() = CType(e.Data.GetData(DataFormats.FileDrop), String())
             If filePaths.Length() > 0 Then
 
                 If IO.File.Exists(filePaths(0)) Then
@@ -526,7 +524,6 @@ Partial Public Class InteropBrowser
     ''' </summary>
     Private Sub RichTextBox1_SelectionChanged(sender As Object, e As EventArgs) Handles RichTextBox1.SelectionChanged
         Me.CopyToCurrentSubtitleToolStripMenuItem.Enabled = (Me.RichTextBox1.SelectionLength > 0)
-        Me.CopyToCurrentSubtitleToolStripMenuItem.Enabled = (Me.RichTextBox1.SelectionLength > 0)
         Me.ReplaceCurrentSubtitleToolStripMenuItem.Enabled = (Me.RichTextBox1.SelectionLength > 0)
         Me.CopyToolStripMenuItem.Enabled = (Me.RichTextBox1.SelectionLength > 0)
     End Sub
@@ -538,7 +535,7 @@ Partial Public Class InteropBrowser
     Private Function IsUnicode(ByVal fileName As String) As Boolean
         Dim FS As New FileStream(fileName, FileMode.Open, FileAccess.Read, FileShare.Read)
         Dim B(3) As Byte
-        Dim Count As Integer = FS.Read(B, 0, 4)
+        FS.Read(B, 0, 4)
         FS.Close()
         If (B(0) = &HFF) AndAlso (B(1) = &HFE) _
            Then
@@ -597,7 +594,7 @@ Partial Public Class InteropBrowser
     ''' Selected text is converted from Unicode to the m_Charset character set before the host
     ''' receives it, so Charset must be set first.
     ''' </summary>
-    Private Sub btnCopySelection_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CopyToCurrentSubtitleToolStripMenuItem.Click
+    Private Sub CopyToCurrentSubtitleToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CopyToCurrentSubtitleToolStripMenuItem.Click
         Dim selectedText As String = Me.RichTextBox1.SelectedText
         selectedText = files.UnicodeToCharsetText(selectedText, Me.m_Charset)
         RaiseEvent CopyButtonClicked(selectedText)
@@ -620,7 +617,7 @@ Partial Public Class InteropBrowser
     ''' <summary>
     ''' Uses the same charset conversion as the copy item; only the raised event differs.
     ''' </summary>
-    Private Sub ToolStripMenuItem2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ReplaceCurrentSubtitleToolStripMenuItem.Click
+    Private Sub ReplaceCurrentSubtitleToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ReplaceCurrentSubtitleToolStripMenuItem.Click
         Dim selectedText As String = Me.RichTextBox1.SelectedText
         selectedText = files.UnicodeToCharsetText(selectedText, Me.m_Charset)
         RaiseEvent ReplaceButtonClicked(selectedText)
