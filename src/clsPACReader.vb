@@ -22,7 +22,7 @@ Public Module clsPACReader
     Private Const UNIPAC_KSC As String = "Korean"
     Private Const UNIPAC_GBK As String = "GBK"
 
-#Region "UniPACX"
+#Region "UniPAC"
     'UniPAC function prototypes
     <DllImport("UniPAC.dll", EntryPoint:="UniPACOpen", CallingConvention:=CallingConvention.Cdecl)>
     Public Function UniPACOpen(ByRef uniPacHandle As Integer) As Integer
@@ -95,7 +95,7 @@ Public Module clsPACReader
     Public Function ReadPACFile(filename As String, fontOneCharset As String, fontTwoCharset As String) As String
 
         Const PAC_FONT_SKIP As Byte = 239                       'US char to be skipped in italic data (conversion from EBU data)
-        Const PAC_FONT_ITATLIC As Byte = 67                     'US char denotes italic font
+        Const PAC_FONT_ITALIC As Byte = 67                      'US char denotes italic font
         Const PAC_FONT_REGULAR As Byte = 87                     'US char denotes regular font (conversion from EBU data)
 
         Dim PACreader As System.IO.BinaryReader
@@ -150,7 +150,7 @@ Public Module clsPACReader
                 psh.length = PACreader.ReadInt16()
 
                 'Read text
-                Dim temp As Integer = 0
+                Dim bytesBeforeText As Integer = 0
                 ' A length of 0 or 1 ends the whole file read, not just this cue.
                 If psh.length <= 1 Then
                     Exit Do
@@ -163,13 +163,13 @@ Public Module clsPACReader
 
                 'Read initial row alignment byte
                 Dim align As Byte = PACreader.ReadByte()
-                ' temp counts the bytes of psh.length used before the text. These are the
-                ' alignment byte, an optional padding byte 39, then three more, so 4 or 5 in all.
-                temp += 1
+                ' bytesBeforeText counts the bytes of psh.length used before the text. These are
+                ' the alignment byte, an optional padding byte 39, then three more, so 4 or 5 in all.
+                bytesBeforeText += 1
 
                 'Peek to see if initial padding byte is present
                 If PACreader.ReadByte() = 39 Then
-                    temp += 1
+                    bytesBeforeText += 1
                 Else
                     ' This is not padding, so step back and let the byte be counted in the
                     ' following three.
@@ -178,15 +178,15 @@ Public Module clsPACReader
 
                 'Read next three bytes
                 Dim bytesRead As Byte() = PACreader.ReadBytes(3)
-                temp += 3
+                bytesBeforeText += 3
 
                 'Read remainder of text
-                If psh.length < temp Then
+                If psh.length < bytesBeforeText Then
                     Exit Do
                 End If
                 ' Example: a length of 30 with padding gives 30 - 5 = 25 text bytes. ReadBytes
                 ' returns fewer if the stream ends first.
-                textData = PACreader.ReadBytes(psh.length - temp)
+                textData = PACreader.ReadBytes(psh.length - bytesBeforeText)
 
                 Dim text As String = ""
                 Dim align_array() As Integer
@@ -270,20 +270,20 @@ Public Module clsPACReader
                                 ' includes the last byte of textData.
                                 Case PAC_FONT_SKIP
 
-                                    Dim bom_buf As Byte() = New Byte() {}
+                                    Dim run_buf As Byte() = New Byte() {}
                                     Dim j As Integer = 0
                                     Do
                                         If i + j + 4 < textData.Length - 1 Then
                                             If textData(i + j + 4) <> 46 Then
-                                                ReDim Preserve bom_buf(j)
+                                                ReDim Preserve run_buf(j)
                                                 If textData(i + j + 4) = 255 Then
                                                     textData(i + j + 4) = 46
                                                 End If
-                                                bom_buf(j) = textData(i + j + 4)
+                                                run_buf(j) = textData(i + j + 4)
                                                 j += 1
                                             Else
-                                                text = text + System.Text.Encoding.Unicode.GetString(System.Text.Encoding.Convert(System.Text.Encoding.UTF8, System.Text.Encoding.Unicode, bom_buf))
-                                                ReDim bom_buf(0)
+                                                text = text + System.Text.Encoding.Unicode.GetString(System.Text.Encoding.Convert(System.Text.Encoding.UTF8, System.Text.Encoding.Unicode, run_buf))
+                                                ReDim run_buf(0)
                                                 ' i lands on the terminating '.', so the loop step
                                                 ' moves past it. Example: with j = 3, the '.' is at
                                                 ' i+7 and reading resumes at i+8.
@@ -291,33 +291,33 @@ Public Module clsPACReader
                                                 Exit Do
                                             End If
                                         Else
-                                            text = text + System.Text.Encoding.Unicode.GetString(System.Text.Encoding.Convert(System.Text.Encoding.UTF8, System.Text.Encoding.Unicode, bom_buf))
-                                            ReDim bom_buf(0)
+                                            text = text + System.Text.Encoding.Unicode.GetString(System.Text.Encoding.Convert(System.Text.Encoding.UTF8, System.Text.Encoding.Unicode, run_buf))
+                                            ReDim run_buf(0)
                                             i += j + 4
                                             Exit Do
                                         End If
                                     Loop
 
                                 ' Italic run: bytes from i+2 up to a '.' are decoded as UTF-8.
-                                Case PAC_FONT_ITATLIC
+                                Case PAC_FONT_ITALIC
 
-                                    Dim bom_buf As Byte() = New Byte() {}
+                                    Dim run_buf As Byte() = New Byte() {}
                                     Dim j As Integer = 0
                                     Do
                                         If i + j + 2 < textData.Length Then
                                             If textData(i + j + 2) <> 46 Then
-                                                ReDim Preserve bom_buf(j)
-                                                bom_buf(j) = textData(i + j + 2)
+                                                ReDim Preserve run_buf(j)
+                                                run_buf(j) = textData(i + j + 2)
                                                 j += 1
                                             Else
-                                                text = text + System.Text.Encoding.Unicode.GetString(System.Text.Encoding.Convert(System.Text.Encoding.UTF8, System.Text.Encoding.Unicode, bom_buf))
-                                                ReDim bom_buf(0)
+                                                text = text + System.Text.Encoding.Unicode.GetString(System.Text.Encoding.Convert(System.Text.Encoding.UTF8, System.Text.Encoding.Unicode, run_buf))
+                                                ReDim run_buf(0)
                                                 i += j + 2
                                                 Exit Do
                                             End If
                                         Else
-                                            text = text + System.Text.Encoding.Unicode.GetString(System.Text.Encoding.Convert(System.Text.Encoding.UTF8, System.Text.Encoding.Unicode, bom_buf))
-                                            ReDim bom_buf(0)
+                                            text = text + System.Text.Encoding.Unicode.GetString(System.Text.Encoding.Convert(System.Text.Encoding.UTF8, System.Text.Encoding.Unicode, run_buf))
+                                            ReDim run_buf(0)
                                             i += j + 2
                                             Exit Do
                                         End If
@@ -330,17 +330,17 @@ Public Module clsPACReader
 
                                     ' Stays Nothing when the run is empty, and PACBytesToUnicode
                                     ' returns "" for that.
-                                    Dim bom_buf As Byte()
+                                    Dim run_buf As Byte()
                                     Dim j As Integer = 0
                                     Do
                                         If i + j + 5 < textData.Length Then
                                             If textData(i + j + 5) <> 254 AndAlso textData(i + j + 5) <> 31 Then
-                                                ReDim Preserve bom_buf(j)
-                                                bom_buf(j) = textData(i + j + 5)
+                                                ReDim Preserve run_buf(j)
+                                                run_buf(j) = textData(i + j + 5)
                                                 j += 1
                                             Else
-                                                text = text + PACBytesToUnicode(bom_buf)
-                                                ReDim bom_buf(0)
+                                                text = text + PACBytesToUnicode(run_buf)
+                                                ReDim run_buf(0)
                                                 ' Leaves i one short of the stopping byte so the
                                                 ' loop step lands on it. The stop byte is at i+j+5,
                                                 ' and i becomes i+j+4.
@@ -348,8 +348,8 @@ Public Module clsPACReader
                                                 Exit Do
                                             End If
                                         Else
-                                            text = text + PACBytesToUnicode(bom_buf)
-                                            ReDim bom_buf(0)
+                                            text = text + PACBytesToUnicode(run_buf)
+                                            ReDim run_buf(0)
                                             i += j + 5
                                             Exit Do
                                         End If
@@ -361,7 +361,7 @@ Public Module clsPACReader
                         ' Plain text runs until the next 254 or 31. j is at least 1 here because
                         ' textData(i) is neither of those.
                         Case Else
-                            Dim bom_buf As Byte()
+                            Dim run_buf As Byte()
                             Dim j As Integer = 0
                             Do
                                 If i + j < textData.Length Then
@@ -370,8 +370,8 @@ Public Module clsPACReader
                                         Case 31, 254
 
                                             'Fix for text exported by Swift
-                                            text = text + PACBytesToUnicode(bom_buf)
-                                            ReDim bom_buf(0)
+                                            text = text + PACBytesToUnicode(run_buf)
+                                            ReDim run_buf(0)
 
                                             ' Example: bytes at 10-13 and a 31 at 14 give j = 4
                                             ' and i = 13. The loop step then moves to 14, so the
@@ -382,18 +382,18 @@ Public Module clsPACReader
                                         Case Else
                                             'Copy array and add new element containing current byte
                                             'in case this is the last byte of the text
-                                            ReDim Preserve bom_buf(j)
+                                            ReDim Preserve run_buf(j)
                                             ' A 255 is written as a space (32) before transcoding.
                                             If textData(i + j) = 255 Then
-                                                bom_buf(j) = 32
+                                                run_buf(j) = 32
                                             Else
-                                                bom_buf(j) = textData(i + j)
+                                                run_buf(j) = textData(i + j)
                                             End If
                                             j += 1
                                     End Select
                                 Else
-                                    text = text + PACBytesToUnicode(bom_buf)
-                                    ReDim bom_buf(0)
+                                    text = text + PACBytesToUnicode(run_buf)
+                                    ReDim run_buf(0)
                                     ' i reaches textData.Length, which ends the For loop.
                                     i += j
 
@@ -489,19 +489,16 @@ Public Module clsPACReader
         If src Is Nothing OrElse src.Length = 0 Then
             Return ""
         End If
-        Dim src_buf As Byte() = src
         Dim chars_made As Integer
         Dim bytes_eaten As Integer
-        Dim src_length As Integer = src.Length
         ' The 512 bytes hold the 255 UTF-16 characters allowed by maxChars (510 bytes) plus spare.
         Dim temp_buf(bufferSize * 2 + 1) As Byte
         ' Passing temp_buf(0) ByRef hands the library the address of the first element, so it
         ' writes straight into the array.
-        Dim transcoder_res As Integer = UniPACTranscodeFrom(uniPacHandle, transcoderHandle, src, src_length, temp_buf(0), bufferSize, bytes_eaten, chars_made, src_buf)
+        Dim transcoder_res As Integer = UniPACTranscodeFrom(uniPacHandle, transcoderHandle, src, src.Length, temp_buf(0), bufferSize, bytes_eaten, chars_made, src)
         Dim unicode_string As String = System.Text.Encoding.Unicode.GetString(temp_buf)
         ' Only the first chars_made characters are kept, and embedded nulls are removed.
-        Dim new_text As String = Replace(Left(unicode_string, chars_made), vbNullChar, "")
-        Return new_text
+        Return Replace(Left(unicode_string, chars_made), vbNullChar, "")
 
     End Function
 
